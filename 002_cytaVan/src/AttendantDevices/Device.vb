@@ -308,7 +308,7 @@ Namespace AttendantDevices
             End Set
         End Property
 
-        Public Property License As Account.Structures.Subscription
+        Public Property License As Account.Structures.Subscription Implements IDevice.License
             Get
                 Return _License
             End Get

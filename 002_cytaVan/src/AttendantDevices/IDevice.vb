@@ -44,6 +44,10 @@ Namespace AttendantDevices
         ''' </summary>
         Property PurchaseInfo As PurchaseInformation
         ''' <summary>
+        ''' Licenza associata al dispositivo
+        ''' </summary>
+        Property License As Subscription
+        ''' <summary>
         ''' Se True il dispositivo è attivo
         ''' </summary>
         Property Flag_Active As Boolean

@@ -22,6 +22,7 @@ Public Interface IAccount
     Property CompanyURL() As String
     Property Email() As String
     Property VerifiedEmail() As Boolean
+    Property Password() As String
     Property Phone() As String
     Property VerifiedPhone() As Boolean
     ''' <summary>

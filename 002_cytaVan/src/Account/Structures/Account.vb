@@ -3,6 +3,8 @@ Imports cytaVan.Account.Enumerations
 Imports cytaVan.Account.Interfaces
 Imports cytaVan.Account.Classes
 Imports cytaVan.WebServiceTools
+Imports AccountLevel = cytaVan.Account.Enumerations.AccountLevel
+Imports License = cytaVan.WebServiceTools.License
 
 Namespace Account.Structures
     ''' <summary>
@@ -95,11 +97,9 @@ Namespace Account.Structures
             End Set
         End Property
         ''' <summary>
-        ''' This property is not part of IAccount, so callers holding the record through the
-        ''' interface cannot reach it. The setter stores the value exactly as given; nothing in this
-        ''' structure transforms it.
+        ''' The setter stores the value exactly as given; nothing in this structure transforms it.
         ''' </summary>
-        Public Property Password As String
+        Public Property Password As String Implements IAccount.Password
             Get
                 Return _PasswordHash
             End Get
@@ -445,10 +445,9 @@ Namespace Account.Structures
             End Set
         End Property
         ''' <summary>
-        ''' Unlike the other members, this is auto-implemented and not part of IActiveAccount. It
-        ''' has no named backing field, and only Clear and direct callers set it.
+        ''' Unlike the other members, this is auto-implemented. It has no named backing field.
         ''' </summary>
-        Public Property [Password] As String
+        Public Property [Password] As String Implements IActiveAccount.Password
         Public Property Phone As String Implements IActiveAccount.Phone
             Get
                 Return _Telefono

@@ -2,6 +2,7 @@ Imports cytaVan.Account.Enumerations
 Imports cytaVan.Account.Interfaces
 Imports cytaVan.Account.Classes
 Imports cytaVan.WebServiceTools
+Imports AccountLevel = cytaVan.Account.Enumerations.AccountLevel
 
 Namespace Account.Structures
     Public Structure LicensedUser

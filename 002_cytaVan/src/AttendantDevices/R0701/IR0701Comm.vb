@@ -4,10 +4,10 @@ Namespace AttendantDevices.R0701
     ''' directly.
     ''' </summary>
     Public Interface IR0701Comm
-        Function Connect() As Structures.FunctionResponse
-        Function Disconnect(ByVal commHandleIndex As Integer) As Structures.FunctionResponse
-        Function GetUsers() As Structures.FunctionResponse
-        Function SetUsers() As Structures.FunctionResponse
-        Function GetRecords() As Structures.FunctionResponse
+        Function Connect() As cytaVan.Structures.FunctionResponse
+        Function Disconnect(ByVal commHandleIndex As Integer) As cytaVan.Structures.FunctionResponse
+        Function GetUsers() As cytaVan.Structures.FunctionResponse
+        Function SetUsers() As cytaVan.Structures.FunctionResponse
+        Function GetRecords() As cytaVan.Structures.FunctionResponse
     End Interface
 End Namespace

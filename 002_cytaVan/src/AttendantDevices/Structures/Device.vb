@@ -166,11 +166,8 @@ Public Structure Device
         End Set
     End Property
 
-    ''' <summary>
-    ''' This property is not part of IDevice.
-    ''' </summary>
     Private _License As Subscription
-    Public Property License As Subscription
+    Public Property License As Subscription Implements IDevice.License
         Get
             Return _License
         End Get
