@@ -1,7 +1,16 @@
 #!/usr/bin/env bash
-# Builds both parts and runs all their tests (net48, under Mono).
+# Builds both parts and runs all their tests (net48, under Mono) against the web service stand-in,
+# which it sets up, starts in the background and stops afterwards.
 set -u
 cd "$(dirname "$0")"
+export MONO_IOMAP=all
+bash stubs/setup.sh || exit 1
+dotnet build stubs -v q -nologo || exit 1
+dotnet stubs/bin/Debug/net10.0/AttendanceService.dll stubs &
+stub=$!
+trap 'kill $stub 2>/dev/null' EXIT
+for _ in $(seq 60); do (exec 3<>/dev/tcp/127.0.0.1/44399) 2>/dev/null && break; sleep 1; done
+
 log=$(mktemp)
 status=0
 for project in 001_altaRio/tests 002_cytaVan/tests; do
