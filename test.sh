@@ -3,7 +3,6 @@
 # which it sets up, starts in the background and stops afterwards.
 set -u
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
 bash stubs/setup.sh || exit 1
 dotnet build stubs -v q -nologo || exit 1
 dotnet stubs/bin/Debug/net10.0/AttendanceService.dll stubs &
@@ -17,6 +16,9 @@ for project in 001_altaRio/tests 002_cytaVan/tests; do
   dotnet test "$project" 2>&1 | tee -a "$log"
   [ "${PIPESTATUS[0]}" -eq 0 ] || status=1
 done
+echo "== examples"
+dotnet build 002_cytaVan/example -v q -nologo >/dev/null &&
+  mono 002_cytaVan/example/bin/Debug/net48/cytaVan.Example.exe "SN-$$" 0000001001 "$(mktemp -d)" || status=1
 grep -E '^(Passed|Failed)!' "$log" | sed -E 's/.*Failed: *([0-9]+), Passed: *([0-9]+).*/\1 \2/' |
   awk '{f+=$1; p+=$2} END {printf "%d passed, %d failed\n", p, f}'
 rm -f "$log"

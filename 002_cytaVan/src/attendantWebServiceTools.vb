@@ -192,11 +192,31 @@ Public Class attendantWebServiceTools
     Public Function AccountRegister(aziendaCodice As String, utenteNome As String, utenteCognome As String, utenteEmail As String, utentePassword As String, salvaPassword As String, flagPrivacy As String, clientVersione As String, clientNome As String, clientIP As String) As String Implements SyncServicesInterface.AccountRegister
         Dim rVal As String = "KO|"
 
+        Try
+            Dim cmd As String = String.Format("{0}|", "~ARE")
+            cmd &= String.Format("{0}|{1}|{2}", Utility.Functions.stringClear(clientVersione), Utility.Functions.stringClear(clientNome), Utility.Functions.stringClear(clientIP))
+            Dim hcmd As String = String.Format("{0}|", Utility.Functions.stringClear(aziendaCodice))
+            hcmd &= String.Format("{0}|{1}|{2}|{3}|", Utility.Functions.stringClear(utenteNome), Utility.Functions.stringClear(utenteCognome), Utility.Functions.stringClear(utenteEmail), Utility.Functions.stringClear(utentePassword))
+            hcmd &= String.Format("{0}|{1}|", Utility.Functions.stringClear(salvaPassword), Utility.Functions.stringClear(flagPrivacy))
+            rVal = RispostaHTTP(cmd, hcmd)
+
+        Catch ex As Exception
+        End Try
+
         Return rVal
     End Function
 
     Public Function AccountConfirm(utenteNome As String, utentePassword As String, clientVersione As String, clientNome As String, clientIP As String) As String Implements SyncServicesInterface.AccountConfirm
         Dim rVal As String = "KO|"
+
+        Try
+            Dim cmd As String = String.Format("{0}|", "~ACF")
+            cmd &= String.Format("{0}|{1}|{2}", Utility.Functions.stringClear(clientVersione), Utility.Functions.stringClear(clientNome), Utility.Functions.stringClear(clientIP))
+            Dim hcmd As String = String.Format("{0}|{1}", Utility.Functions.stringClear(utenteNome), Utility.Functions.stringClear(utentePassword))
+            rVal = RispostaHTTP(cmd, hcmd)
+
+        Catch ex As Exception
+        End Try
 
         Return rVal
     End Function
@@ -399,6 +419,13 @@ Public Class attendantWebServiceTools
 
     Public Function DeviceConfirm(aziendaCodice As String, productCode As String, serialNumber As String, userID As String, clientVersion As String, clientName As String, clientIP As String) As String Implements SyncServicesInterface.DeviceConfirm
         Dim rVal As String = "KO|"
+        Try
+            Dim cmd As String = String.Format("{0}|{1}|{2}|{3}|{4}|", "~DCF", Utility.Functions.stringClear(aziendaCodice), Utility.Functions.stringClear(productCode), Utility.Functions.stringClear(serialNumber), Utility.Functions.stringClear(userID))
+            cmd &= String.Format("{0}|{1}|{2}", Utility.Functions.stringClear(clientVersion), Utility.Functions.stringClear(clientName), Utility.Functions.stringClear(clientIP))
+            rVal = RispostaCheckHTTP(cmd)
+
+        Catch ex As Exception
+        End Try
 
         Return rVal
     End Function

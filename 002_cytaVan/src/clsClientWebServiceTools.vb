@@ -196,12 +196,38 @@ Public Class clsClientWebServiceTools
                                ByVal clientVersione As String, ByVal clientNome As String, ByVal clientIP As String) As String Implements WebServiceTools.SyncServicesInterface.AccountRegister
         Dim _ris As String = "KO|"
 
+        Try
+            Dim _richiesta As String = String.Format("{0}|", "~ARE")
+            _richiesta &= String.Format("{0}|{1}|{2}", stringClear(clientVersione), stringClear(clientNome), stringClear(clientIP))
+
+            Dim _dati As String = String.Format("{0}|", stringClear(aziendaCodice))
+            _dati &= String.Format("{0}|{1}|{2}|{3}|", stringClear(utenteNome), stringClear(utenteCognome), stringClear(utenteEmail), stringClear(utentePassword))
+            _dati &= String.Format("{0}|{1}|", stringClear(salvaPassword), stringClear(flagPrivacy))
+
+            _ris = RispostaHTTP(_richiesta, _dati)
+
+        Catch ex As Exception
+
+        End Try
+
         Return _ris
     End Function
 
     Public Overloads Function AccountConfirm(ByVal utenteNome As String, ByVal utentePassword As String, _
                                                   ByVal clientVersione As String, ByVal clientNome As String, ByVal clientIP As String) As String Implements WebServiceTools.SyncServicesInterface.AccountConfirm
         Dim _ris As String = "KO|"
+
+        Try
+            Dim _richiesta As String = String.Format("{0}|", "~ACF")
+            _richiesta &= String.Format("{0}|{1}|{2}", stringClear(clientVersione), stringClear(clientNome), stringClear(clientIP))
+
+            Dim _dati As String = String.Format("{0}|{1}", stringClear(utenteNome), stringClear(utentePassword))
+
+            _ris = RispostaHTTP(_richiesta, _dati)
+
+        Catch ex As Exception
+
+        End Try
 
         Return _ris
     End Function
@@ -436,6 +462,16 @@ Public Class clsClientWebServiceTools
     Public Overloads Function DeviceConfirm(ByVal aziendaCodice As String, ByVal productCode As String, ByVal serialNumber As String, ByVal userID As String,
                                                  ByVal clientVersion As String, ByVal clientName As String, ByVal clientIP As String) As String Implements WebServiceTools.SyncServicesInterface.DeviceConfirm
         Dim _ris As String = "KO|"
+
+        Try
+            Dim _richiesta As String = String.Format("{0}|{1}|{2}|{3}|{4}|", "~DCF", stringClear(aziendaCodice), stringClear(productCode), stringClear(serialNumber), stringClear(userID))
+            _richiesta &= String.Format("{0}|{1}|{2}", stringClear(clientVersion), stringClear(clientName), stringClear(clientIP))
+
+            _ris = RispostaCheckHTTP(_richiesta)
+
+        Catch ex As Exception
+
+        End Try
 
         Return _ris
     End Function

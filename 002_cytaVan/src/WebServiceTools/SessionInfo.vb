@@ -28,8 +28,7 @@ Namespace WebServiceTools
         End Sub
 
         ''' <summary>
-        ''' userID is stored in Username, while the hash reads User. TotalLogin counts calls, so a
-        ''' call made on a copy is lost.
+        ''' TotalLogin counts calls, so a call made on a copy is lost.
         ''' </summary>
         Public Sub UpdateInfo(name As String, IP As String, version As String, companyCode As String, userID As String)
             Try
@@ -47,7 +46,7 @@ Namespace WebServiceTools
 
         Public Function GenerateClientHash(Optional ByVal updateValue As Boolean = False) As String
             ' The result is stored in ClientHash only when updateValue is True.
-            Dim resp As String = SessionInfo.GenerateClientHash(Company, User, ClientName, SavePassword)
+            Dim resp As String = SessionInfo.GenerateClientHash(Company, Username, ClientName, SavePassword)
             If updateValue Then
                 ClientHash = resp
             End If
