@@ -78,7 +78,7 @@ Public Class FromString
     Public Shared Function ToDateTime(ByVal value As String) As DateTime
         Dim Results As New DateTime(1900, 1, 1, 0, 0, 0)
         Try
-            Results = New DateTime(CInt(value.Substring(0, 4)), CInt(value.Substring(5, 2)), CInt(value.Substring(8, 2)), If(value.Trim.Length > 13, CInt(value.Substring(11, 2)), 0), If(value.Trim.Length > 16, CInt(value.Substring(14, 2)), 0), If(value.Trim.Length > 19, CInt(value.Substring(17, 2)), 0))
+            Results = New DateTime(CInt(value.Substring(0, 4)), CInt(value.Substring(5, 2)), CInt(value.Substring(8, 2)), If(value.Trim.Length >= 13, CInt(value.Substring(11, 2)), 0), If(value.Trim.Length >= 16, CInt(value.Substring(14, 2)), 0), If(value.Trim.Length >= 19, CInt(value.Substring(17, 2)), 0))
         Catch ex As Exception
         End Try
         Return Results
@@ -99,10 +99,10 @@ Public Class FromString
         End Try
         Return Results
     End Function
-    Public Shared Function ToLong(ByVal value As String) As Integer
-        Dim Results As Integer = 0
+    Public Shared Function ToLong(ByVal value As String) As Long
+        Dim Results As Long = 0
         Try
-            Results = CInt(value)
+            Results = CLng(value)
         Catch ex As Exception
         End Try
         Return Results

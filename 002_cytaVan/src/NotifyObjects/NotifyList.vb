@@ -9,8 +9,8 @@ Namespace NotifyObjects
 
         Public Sub SortByGroup()
 
-            ' Ordering comes from T's default comparison; nothing here groups items explicitly.
-            Me.Items.Sort()
+            ' Orders the notifications by Group, so those of one group stand together.
+            Me.Items.Sort(Function(x, y) String.Compare(x.Group, y.Group))
 
         End Sub
 

@@ -46,8 +46,7 @@ Namespace WebServiceTools
                     strArray = item.Split("="c)
                     Select Case strArray(0).ToLower
                         Case "Data Source".ToLower : Me.ServerName = strArray(1)
-                        ' Initial Catalog is stored in Name, not in DatabaseName.
-                        Case "Initial Catalog".ToLower : Me.Name = strArray(1)
+                        Case "Initial Catalog".ToLower : Me.DatabaseName = strArray(1)
                         Case "User ID".ToLower : Me.UserName = strArray(1)
                         Case "Password".ToLower : Me.Password = strArray(1)
                     End Select

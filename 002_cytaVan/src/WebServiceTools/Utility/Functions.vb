@@ -173,6 +173,7 @@ Partial Public Class Functions
         Dim validity As Boolean = False
         Try
             result = createLicenseKey(subscription.Company, subscription.SerialNumber, subscription.Product, subscription.MaxUser, subscription.ExpireDate, subscription.NFR)
+            validity = result.Length > 0
             If validity And updateValues Then
                 subscription.LicenseKey = result
                 If subscription.LicenseKey.Length > 0 Then subscription.LicenseHash = hashcodeCreate(subscription.LicenseKey)
