@@ -17,6 +17,8 @@ for project in 001_altaRio/tests 002_cytaVan/tests; do
   [ "${PIPESTATUS[0]}" -eq 0 ] || status=1
 done
 echo "== examples"
+dotnet build 001_altaRio/example -v q -nologo >/dev/null &&
+  mono 001_altaRio/example/bin/Debug/net48/altaRio.Example.exe C001 01234567890 2026-10-01 2026-11-30 "$(mktemp -d)" || status=1
 dotnet build 002_cytaVan/example -v q -nologo >/dev/null &&
   mono 002_cytaVan/example/bin/Debug/net48/cytaVan.Example.exe "SN-$$" 0000001001 "$(mktemp -d)" || status=1
 grep -E '^(Passed|Failed)!' "$log" | sed -E 's/.*Failed: *([0-9]+), Passed: *([0-9]+).*/\1 \2/' |

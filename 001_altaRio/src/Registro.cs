@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.IO;
 
 namespace altaRio
 {
@@ -62,7 +63,22 @@ namespace altaRio
 
         public static void Salva(string Percorso)
         {
+            try
+            {
+                string Cartella = Path.GetDirectoryName(Path.GetFullPath(Percorso));
+                if (!Directory.Exists(Cartella))
+                    Directory.CreateDirectory(Cartella);
 
+                using (StreamWriter sw = new StreamWriter(Percorso, false))
+                {
+                    foreach (elementoLog Evento in Eventi)
+                        sw.WriteLine(String.Format("{0:yyyy-MM-dd HH:mm:ss} - {1}: {2}", Evento.Data, Evento.Tipo, (Evento.Messaggio ?? "").Replace("\r\n", " ")));
+                }
+            }
+            catch (Exception ex)
+            {
+                AggiungiEvento(new elementoLog { Tipo = tipoLog.Errore, Messaggio = "Errore nel salvataggio del registro.\r\n" + ex.Message, Data = DateTime.Now });
+            }
         }
 
     }
