@@ -29,6 +29,7 @@ public class AttendanceService
     readonly List<Device> devices = new();
     readonly List<User> users = new();
     readonly object gate = new();
+    int recordCounter;
 
     public AttendanceService(string seedPath)
     {
@@ -39,7 +40,6 @@ public class AttendanceService
         foreach (var n in data.Notifications) { n.Title = Clear(n.Title); n.Description = Clear(n.Description); }
         foreach (var r in data.Records) { r.Number = ++recordCounter; r.Time = Clear(r.Time); r.Processed = true; }
     }
-    int recordCounter;
 
     // ---- encodings shared with the clients ----
     public static string Clear(string text) => (text ?? "").Trim().Replace(".", ",").Replace("/", "Ç").Replace("#", "ü").Replace("\\", "{").Replace(":", "}").Replace("&", "+ECOMM+");
@@ -51,6 +51,7 @@ public class AttendanceService
     static string Day(DateTime date) => date.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture);
     static string Flag(bool value) => value ? "1" : "0";
     static string At(string[] values, int index) => index < values.Length ? values[index] : "";
+    static string[] Fields(string row, int count) { var values = row.Split(Sep); return Enumerable.Range(0, count).Select(i => At(values, i)).ToArray(); }
     static string Row(params object[] fields) => string.Join(Sep, fields) + Sep;
     static bool Today(DateTime start, DateTime end) => start <= DateTime.Now && end >= DateTime.Now;
 
@@ -167,7 +168,7 @@ public class AttendanceService
         var count = 0;
         foreach (var row in rows.Split(RowSep, StringSplitOptions.RemoveEmptyEntries))
         {
-            var fields = Enumerable.Range(0, 6).Select(i => At(row.Split(Sep), i)).ToArray();
+            var fields = Fields(row, 6);
             users.RemoveAll(u => u.Company == company && u.Fields[0] == fields[0]);
             users.Add(new User { Company = company, Fields = fields });
             count++;
@@ -215,7 +216,7 @@ public class AttendanceService
         var count = 0;
         foreach (var row in rows.Split(RowSep, StringSplitOptions.RemoveEmptyEntries))
         {
-            var fields = Enumerable.Range(0, 17).Select(i => At(row.Split(Sep), i)).ToArray();
+            var fields = Fields(row, 17);
             devices.RemoveAll(dev => dev.Fields[0] == fields[0]);
             devices.Add(new Device { Company = company, Fields = fields });
             count++;
