@@ -69,11 +69,11 @@ namespace altaRio
                 if (!Directory.Exists(Cartella))
                     Directory.CreateDirectory(Cartella);
 
-                using (StreamWriter sw = new StreamWriter(Percorso, false))
-                {
-                    foreach (elementoLog Evento in Eventi)
-                        sw.WriteLine(String.Format("{0:yyyy-MM-dd HH:mm:ss} - {1}: {2}", Evento.Data, Evento.Tipo, (Evento.Messaggio ?? "").Replace("\r\n", " ")));
-                }
+                StreamWriter sw = new StreamWriter(Percorso, false);
+                foreach (elementoLog Evento in Eventi)
+                    sw.WriteLine(String.Format("{0:yyyy-MM-dd HH:mm:ss} - {1}: {2}", Evento.Data, Evento.Tipo, Evento.Messaggio.Replace("\r\n", " ")));
+                sw.Close();
+                sw.Dispose();
             }
             catch (Exception ex)
             {

@@ -3,6 +3,16 @@ Imports cytaVan.Converters
 Public Class ConvertersTests
 
     <Fact>
+    Public Sub CryptoServiceGivesTheTextBackOnlyWithTheSameKey()
+        Const text As String = "0000001001|2026-11-03 08:15:00|Giulia Neri"
+        Dim encrypted = New cytaVan.clsCryptoService("CHIAVE-PRESENZE").EncryptData(text)
+
+        Assert.NotEqual(text, encrypted)
+        Assert.Equal(text, New cytaVan.clsCryptoService("CHIAVE-PRESENZE").DecryptData(encrypted))
+        Assert.NotEqual(text, New cytaVan.clsCryptoService("ALTRA-CHIAVE").DecryptData(encrypted))
+    End Sub
+
+    <Fact>
     Public Sub ToIPAddressPadsEachSegment()
         Assert.Equal("192.168.001.005", FromString.ToIPAddress("192.168.1.5"))
         Assert.Equal("010.000.000.000", FromString.ToIPAddress("10.300"))

@@ -8,4 +8,14 @@ Public Class DatabaseConnectionTests
         Assert.Equal("Server=srv01;Database=Presenze;User Id=sa;Password=segreta;Application Name=cytaVan;MultipleActiveResultSets=True;Max Pool Size=100;", database.ConnectionString)
     End Sub
 
+    <Fact>
+    Public Sub SetConnectionStringTrimsKeysAndKeepsAnEqualsSignInTheValue()
+        Dim database As New WebServiceTools.DatabaseConnection
+        database.SetConnectionString("Data Source=SRV03; Initial Catalog=DB5; User ID=u5; Password=ab=cd")
+        Assert.Equal("SRV03", database.ServerName)
+        Assert.Equal("DB5", database.DatabaseName)
+        Assert.Equal("u5", database.UserName)
+        Assert.Equal("ab=cd", database.Password)
+    End Sub
+
 End Class

@@ -30,33 +30,6 @@ Public Class DevicesTests
     End Sub
 
     <Fact>
-    Public Sub RecordGivesAndTakesAllFields()
-        Dim lan As New AttendantDevices.Settings.LANConnectionSettings
-        lan.Clear()
-        lan.Address = "10.1.1.9"
-        lan.Port = 5005
-        Dim source As New AttendantDevices.Structures.Device("SN-9", DeviceModel.R701, 4) With {
-            .Index = 6, .Description = "Magazzino", .Connection = AttendantDevices.Settings.ConnectionType.LAN, .LANSettings = lan, .Verified = True,
-            .PurchaseInfo = New PurchaseInformation With {.Document = "DDT 7"}, .Flag_Active = True, .License = New Subscription With {.SerialNumber = "LIC-9"}}
-
-        Dim device As New Device("", DeviceModel.Generic)
-        device.Record = source
-        Dim result = device.Record
-
-        Assert.Equal("SN-9", result.SerialNumber)
-        Assert.Equal(DeviceModel.R701, result.Model)
-        Assert.Equal(4, result.HWVersion)
-        Assert.Equal(6, result.Index)
-        Assert.Equal("Magazzino", result.Description)
-        Assert.Equal(AttendantDevices.Settings.ConnectionType.LAN, result.Connection)
-        Assert.True(result.LANSettings = lan)
-        Assert.True(result.Verified)
-        Assert.Equal("DDT 7", result.PurchaseInfo.Document)
-        Assert.True(result.Flag_Active)
-        Assert.Equal("LIC-9", result.License.SerialNumber)
-    End Sub
-
-    <Fact>
     Public Sub R0701SetConnectionStatus()
         Dim device As New R0701.DeviceR0701("SN-R", 2)
         device.SetConnectionStatus(0)

@@ -30,4 +30,16 @@ Public Class EventLoggerTests
         Assert.Contains(IO.File.ReadAllLines(logger.Settings.FilePath), Function(l) l.EndsWith("Result: Timbratura salvata"))
     End Sub
 
+    <Fact>
+    Public Sub SaveAndExportWriteTheLastKeptEntryOnceWhenTheClosingEntryIsFiltered()
+        Dim logger As New EventLoggerEngine(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N")), EventLogLevel.Result)
+        logger.Add("Lettura badge 0000001001 fallita", EventLogType.Device, EventLogLevel.ERROR)
+        logger.Add("Timbrature inviate: 3", EventLogType.Record, EventLogLevel.Result)
+
+        Assert.True(logger.Save("Chiusura turno").Result)
+        Assert.Equal(2, IO.File.ReadAllLines(logger.Settings.FilePath).Length)
+        Assert.True(logger.Export().Result)
+        Assert.Equal(2, IO.File.ReadAllLines(logger.Settings.FilePath).Length)
+    End Sub
+
 End Class

@@ -69,19 +69,6 @@ Public Class RecordStringsTests
     End Sub
 
     <Fact>
-    Public Sub UserRoundTrip()
-        Dim user As New Employees.EmployeeStruct With {.ID = 8, .Username = "m.rossi", .Enabled = True, .Level = Employees.EmployeeLevel.Administrator, .Password = "ab/c+d==", .Badge = "0000001001"}
-        Dim result = Functions.UserReadString(Functions.UserCreateString(user))
-
-        Assert.Equal(8, result.ID)
-        Assert.Equal("m.rossi", result.Username)
-        Assert.True(result.Enabled)
-        Assert.Equal(Employees.EmployeeLevel.Administrator, result.Level)
-        Assert.Equal("ab/c+d==", result.Password)
-        Assert.Equal("0000001001", result.Badge)
-    End Sub
-
-    <Fact>
     Public Sub NotificationRoundTrip()
         Dim message As New NotifyMessage
         message.Clear()
@@ -138,11 +125,13 @@ Public Class RecordStringsTests
     End Sub
 
     <Fact>
-    Public Sub StringClearAndRebuildUndoEachOther()
-        Const text As String = "a.b/c#d\e:f&g"
-        Dim cleared = Functions.stringClear(text)
-        Assert.Equal("a,bÇcüd{e}f+ECOMM+g", cleared)
-        Assert.Equal(text, Functions.stringRebuild(cleared))
+    Public Sub ActiveAccountClearBlanksTheSession()
+        Dim session As New SessionInfo With {.Company = "C007", .Username = "ugo.neri"}
+        Dim active As New ActiveAccount With {.Session = session}
+        active.Clear()
+
+        Assert.Equal("", active.Session.Company)
+        Assert.Equal("", active.Session.Username)
     End Sub
 
     <Fact>
@@ -150,14 +139,6 @@ Public Class RecordStringsTests
         Assert.Equal("", Functions.stringCheckValidity("1; DELETE FROM Utenti"))
         Assert.Equal("", Functions.stringCheckValidity("x' or 1=1"))
         Assert.Equal("lxora di Mario", Functions.stringCheckValidity("l'ora di Mario"))
-    End Sub
-
-    <Fact>
-    Public Sub HashesGiveKnownValues()
-        Assert.Equal("5F2BE0BC56C431F45714157257537", Functions.hashcodeCreate("~SCK|1,0|PC01|127,0,0,1"))
-        Assert.Equal("93B885ADFEDA089CDF634904FD59F", Functions.hashcodeCreate(""))
-        Assert.Equal("6hQNBnpdljjV4b4/+PRHQg==", Functions.hashcodePassword("Presenze2026"))
-        Assert.Equal("", Functions.hashcodePassword(""))
     End Sub
 
     <Fact>

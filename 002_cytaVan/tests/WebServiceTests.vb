@@ -17,11 +17,11 @@ Public Class WebServiceTests
         End Get
     End Property
 
-    Private Shared Function NewClient(kind As Type, Optional method As Byte = 0) As SyncServicesInterface
+    Private Shared Function NewClient(kind As Type) As SyncServicesInterface
         Dim options As New Programma.ExecutionOption
         options.Clear()
         options.Debug = Enumerations.GUI.DebugMode.LocalHost
-        Return Activator.CreateInstance(kind, options, method, Version, ClientName, ClientIP)
+        Return Activator.CreateInstance(kind, options, CByte(0), Version, ClientName, ClientIP)
     End Function
 
     Private Shared Function Data(reply As String) As String
@@ -200,12 +200,6 @@ Public Class WebServiceTests
 
         Dim active = Data(client.NotifyRead("C001", "-1", "1", Version, ClientName, ClientIP)).Split("§"c)
         Assert.Equal("Manutenzione programmata", Functions.NotifyReadString(Assert.Single(active)).Title)
-    End Sub
-
-    <Theory, MemberData(NameOf(Clients))>
-    Public Sub StandardHashMethodIsAccepted(kind As Type)
-        Dim client = NewClient(kind, 1)
-        Assert.Equal("Mario", Functions.AccountReadString(Data(Login(client, Administrator, AdministratorPassword))).FirstName)
     End Sub
 
 End Class

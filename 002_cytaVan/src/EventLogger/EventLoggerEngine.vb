@@ -243,13 +243,13 @@ Namespace EventLogger
 
                     Next
 
-                    ' Written on its own because the loop has already finished. The last list item
-                    ' is this entry only when Info passes the filter.
-                    Me.Add(Description, EventLogType.Log, EventLogLevel.Info)
+                    ' Written on its own because the loop has already finished, and only when Info
+                    ' passes the filter, so that it is then the last list item.
+                    If Me.Add(Description, EventLogType.Log, EventLogLevel.Info).Result Then
 
-                    ' An empty Logs makes the index -1; the exception is caught and returned as
-                    ' Error.
-                    writer.WriteLine(Me.Logs.Item(Me.Logs.Count - 1).ToString)
+                        writer.WriteLine(Me.Logs.Item(Me.Logs.Count - 1).ToString)
+
+                    End If
 
                     writer.Close()
 
@@ -308,9 +308,11 @@ Namespace EventLogger
 
                 Next
 
-                Me.Add("Creazione file log completata", EventLogType.Log, EventLogLevel.Info)
+                If Me.Add("Creazione file log completata", EventLogType.Log, EventLogLevel.Info).Result Then
 
-                writer.WriteLine(Me.Logs.Item(Me.Logs.Count - 1).ToString)
+                    writer.WriteLine(Me.Logs.Item(Me.Logs.Count - 1).ToString)
+
+                End If
 
                 writer.Close()
 

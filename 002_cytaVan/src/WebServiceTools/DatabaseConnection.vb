@@ -35,16 +35,16 @@ Namespace WebServiceTools
             End Get
         End Property
         ''' <summary>
-        ''' Keys match ignoring case but not surrounding spaces. An error stops parsing, and fields
-        ''' set before it keep their new values.
+        ''' Keys match ignoring case and surrounding spaces; a value keeps any "=" after the first.
+        ''' An error stops parsing, and fields set before it keep their new values.
         ''' </summary>
         Public Sub SetConnectionString(ByVal stringParam As String)
             Try
                 Dim strArray As String()
                 Dim stringList As String() = stringParam.Split(";"c)
                 For Each item As String In stringList
-                    strArray = item.Split("="c)
-                    Select Case strArray(0).ToLower
+                    strArray = item.Split(New Char() {"="c}, 2)
+                    Select Case strArray(0).Trim.ToLower
                         Case "Data Source".ToLower : Me.ServerName = strArray(1)
                         Case "Initial Catalog".ToLower : Me.DatabaseName = strArray(1)
                         Case "User ID".ToLower : Me.UserName = strArray(1)

@@ -358,9 +358,9 @@ Namespace Account.Structures
                 ' OriginalCompany is reset together with Company, so both company values start out
                 ' blank.
                 OriginalCompany = New Company
-                ' Clear resets the session through its own Clear method rather than replacing the
-                ' session value.
-                Session.Clear()
+                ' Clear resets the stored session through its own Clear method rather than
+                ' replacing the session value; the Session property would hand back a copy.
+                _Sessione.Clear()
                 LoggedIn = False
                 Terminal = ""
                 TempExecCode = ""
