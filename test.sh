@@ -3,6 +3,8 @@
 # which it sets up, starts in the background and stops afterwards.
 set -u
 cd "$(dirname "$0")"
+# altaRio reads its mode and the key shared with the service from the environment
+export ALTARIO_DEBUG_MODE=LocalHost ALTARIO_CHIAVE_CONDIVISA=YOUR_SHARED_KEY
 bash stubs/setup.sh || exit 1
 dotnet build stubs -v q -nologo || exit 1
 dotnet stubs/bin/Debug/net10.0/AttendanceService.dll stubs &

@@ -69,11 +69,9 @@ namespace altaRio
                 if (!Directory.Exists(Cartella))
                     Directory.CreateDirectory(Cartella);
 
-                StreamWriter sw = new StreamWriter(Percorso, false);
-                foreach (elementoLog Evento in Eventi)
-                    sw.WriteLine(String.Format("{0:yyyy-MM-dd HH:mm:ss} - {1}: {2}", Evento.Data, Evento.Tipo, Evento.Messaggio.Replace("\r\n", " ")));
-                sw.Close();
-                sw.Dispose();
+                using (StreamWriter sw = new StreamWriter(Percorso, false))
+                    foreach (elementoLog Evento in Eventi)
+                        sw.WriteLine(String.Format("{0:yyyy-MM-dd HH:mm:ss} - {1}: {2}", Evento.Data, Evento.Tipo, Evento.Messaggio.Replace("\r\n", " ")));
             }
             catch (Exception ex)
             {

@@ -1,3 +1,5 @@
+using System;
+
 namespace altaRio
 {
     sealed class @base
@@ -10,6 +12,7 @@ namespace altaRio
             DebugMode
         }
 
-        internal static debugModeType debugMode = debugModeType.LocalHost;
+        // NoDebug (server di rilascio), salvo un'altra modalità nella variabile d'ambiente ALTARIO_DEBUG_MODE, per esempio LocalHost
+        internal static debugModeType debugMode = Enum.TryParse(Environment.GetEnvironmentVariable("ALTARIO_DEBUG_MODE"), out debugModeType modo) ? modo : debugModeType.NoDebug;
     }
 }

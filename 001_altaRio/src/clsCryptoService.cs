@@ -57,6 +57,8 @@ namespace altaRio
             }
             catch (Exception ex)
             {
+                //invalid text or a wrong key must not give an empty text: the caller gets the error
+                throw;
             }
 
             //convert decrypted data / byte array to string 

@@ -1,3 +1,5 @@
+using System;
+using System.Security.Cryptography;
 using altaRio;
 using Xunit;
 
@@ -11,6 +13,7 @@ public class CryptoServiceTests
 
         Assert.NotEqual(text, encrypted);
         Assert.Equal(text, new clsCryptoService("YOUR_SHARED_KEY").DecryptData(encrypted));
-        Assert.NotEqual(text, new clsCryptoService("ANOTHER_KEY").DecryptData(encrypted));
+        Assert.ThrowsAny<CryptographicException>(() => new clsCryptoService("ANOTHER_KEY").DecryptData(encrypted));
+        Assert.Throws<FormatException>(() => new clsCryptoService("YOUR_SHARED_KEY").DecryptData("non è Base64"));
     }
 }

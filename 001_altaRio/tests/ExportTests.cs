@@ -63,4 +63,21 @@ public class ExportTests
         Assert.StartsWith("Download cartellino non riuscito.", evento.Messaggio);
         Assert.Contains("Partita IVA", evento.Messaggio);
     }
+
+    [Fact]
+    public void AnotherSharedKeyGivesNothingAnErrorAndNoFile()
+    {
+        string cartella = NuovaCartella(), chiave = Environment.GetEnvironmentVariable("ALTARIO_CHIAVE_CONDIVISA");
+        Environment.SetEnvironmentVariable("ALTARIO_CHIAVE_CONDIVISA", "ALTRA_CHIAVE");
+        try
+        {
+            Assert.Equal("", Export.DownloadToJSON(Azienda, PartitaIVA, Ottobre, FineOttobre, "", cartella));
+        }
+        finally
+        {
+            Environment.SetEnvironmentVariable("ALTARIO_CHIAVE_CONDIVISA", chiave);
+        }
+        Assert.False(Directory.Exists(cartella));
+        Assert.Equal(Registro.tipoLog.Errore, Registro.Eventi.Last().Tipo);
+    }
 }

@@ -54,20 +54,18 @@ namespace altaRio.Cartellino
                         HttpWebRequest req = (HttpWebRequest)WebRequest.Create(SiteUri);
                         req.Method = "GET";
                         req.ContentType = "text";
-                        HttpWebResponse resp = (HttpWebResponse)req.GetResponse();
-                        StreamReader read = new StreamReader(resp.GetResponseStream());
-                        Response = read.ReadToEnd();
-                        resp.Close();
+                        using (HttpWebResponse resp = (HttpWebResponse)req.GetResponse())
+                        using (StreamReader read = new StreamReader(resp.GetResponseStream()))
+                            Response = read.ReadToEnd();
                     }
                     else if (SiteUri.Scheme == Uri.UriSchemeHttps)
                     {
                         HttpWebRequest req = (HttpWebRequest)WebRequest.Create(SiteUri);
                         req.Method = "GET";
                         req.ContentType = "text";
-                        HttpWebResponse resp = (HttpWebResponse)req.GetResponse();
-                        StreamReader read = new StreamReader(resp.GetResponseStream());
-                        Response = read.ReadToEnd();
-                        resp.Close();
+                        using (HttpWebResponse resp = (HttpWebResponse)req.GetResponse())
+                        using (StreamReader read = new StreamReader(resp.GetResponseStream()))
+                            Response = read.ReadToEnd();
                     }
 
                     if (Response.StartsWith("\""))
@@ -86,7 +84,7 @@ namespace altaRio.Cartellino
                         {
                             case "OK":
                                 Connesso = true;
-                                clsCryptoService crp = new clsCryptoService("YOUR_SHARED_KEY");
+                                clsCryptoService crp = new clsCryptoService(Environment.GetEnvironmentVariable("ALTARIO_CHIAVE_CONDIVISA"));
                                 RSP = crp.DecryptData(Dati[1]).Replace("\\", "\"").Replace("+vbCrLf+", "\r\n").Replace("+vbTab+", "\t");
                                 Registro.AggiungiEvento(new Registro.elementoLog { Tipo = Registro.tipoLog.Evento, Messaggio = "Download cartellino completato correttamente.", Data = DateTime.Now });
                                 break;
@@ -188,10 +186,8 @@ namespace altaRio.Cartellino
                         {
                             try
                             {
-                                StreamWriter sw = new StreamWriter(Path.Combine(Percorso, NomeFileRif));
-                                sw.Write(RSP);
-                                sw.Close();
-                                sw.Dispose();
+                                using (StreamWriter sw = new StreamWriter(Path.Combine(Percorso, NomeFileRif)))
+                                    sw.Write(RSP);
                                 Registro.AggiungiEvento(new Registro.elementoLog { Tipo = Registro.tipoLog.Evento, Messaggio = String.Format("Scrittura file completata correttamente.{0}File disponibile in:{1}{2}", "\r\n", "\r\n", Percorso), Data = DateTime.Now });
                             }
                             catch (Exception e)
