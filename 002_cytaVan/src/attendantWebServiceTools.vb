@@ -601,7 +601,9 @@ Public Class attendantWebServiceTools
                     Dim HTTPReq As HttpWebRequest = WebRequest.Create(URLContents)
                     HTTPReq.Method = "GET"
                     Dim HTTPResp As HttpWebResponse = HTTPReq.GetResponse()
-                    retVal = New System.IO.StreamReader(HTTPResp.GetResponseStream).ReadToEnd
+                    Using sr = New System.IO.StreamReader(HTTPResp.GetResponseStream)
+                        retVal = sr.ReadToEnd
+                    End Using
 
                     retVal = retVal.Replace("""", "")
                     HTTPResp.Close()
@@ -610,7 +612,9 @@ Public Class attendantWebServiceTools
                     Dim HTTPSReq As HttpWebRequest = WebRequest.Create(URLContents)
                     HTTPSReq.Method = "GET"
                     Dim HTTPSResp As HttpWebResponse = HTTPSReq.GetResponse()
-                    retVal = New System.IO.StreamReader(HTTPSResp.GetResponseStream).ReadToEnd
+                    Using sr = New System.IO.StreamReader(HTTPSResp.GetResponseStream)
+                        retVal = sr.ReadToEnd
+                    End Using
                     retVal = retVal.Replace("""", "")
                     HTTPSResp.Close()
 

@@ -650,7 +650,9 @@ Public Class clsClientWebServiceTools
                     _http.Method = "GET"
 
                     Dim risposta As Net.HttpWebResponse = _http.GetResponse
-                    _ris = New System.IO.StreamReader(risposta.GetResponseStream).ReadToEnd()
+                    Using _reader = New System.IO.StreamReader(risposta.GetResponseStream)
+                        _ris = _reader.ReadToEnd()
+                    End Using
 
                     _ris = _ris.Replace("""", "")
 
@@ -661,7 +663,9 @@ Public Class clsClientWebServiceTools
                     _http.Method = "GET"
 
                     Dim risposta As Net.HttpWebResponse = _http.GetResponse
-                    _ris = New System.IO.StreamReader(risposta.GetResponseStream).ReadToEnd()
+                    Using _reader = New System.IO.StreamReader(risposta.GetResponseStream)
+                        _ris = _reader.ReadToEnd()
+                    End Using
 
                     _ris = _ris.Replace("""", "")
 

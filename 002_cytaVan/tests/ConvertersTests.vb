@@ -9,7 +9,8 @@ Public Class ConvertersTests
 
         Assert.NotEqual(text, encrypted)
         Assert.Equal(text, New cytaVan.clsCryptoService("CHIAVE-PRESENZE").DecryptData(encrypted))
-        Assert.NotEqual(text, New cytaVan.clsCryptoService("ALTRA-CHIAVE").DecryptData(encrypted))
+        Assert.ThrowsAny(Of Security.Cryptography.CryptographicException)(Function() New cytaVan.clsCryptoService("ALTRA-CHIAVE").DecryptData(encrypted))
+        Assert.Throws(Of FormatException)(Function() New cytaVan.clsCryptoService("CHIAVE-PRESENZE").DecryptData("non è Base64"))
     End Sub
 
     <Fact>

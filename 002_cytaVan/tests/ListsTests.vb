@@ -34,6 +34,13 @@ Public Class ListsTests
         Assert.Equal(EmployeeLevel.Administrator, employee.Level)
         Assert.True(employee.Enabled)
         Assert.Same(employee, list.SelectedItem)
+
+        employee = New Employee
+        employee.SetPermission(New Permission With {.ID = 4, .Type = PermissionType.Badge, .Value = "0000004004", .Level = EmployeeLevel.Administrator, .Enabled = True})
+        Assert.Equal(4, employee.ID)
+        Assert.Equal(EmployeeLevel.Administrator, employee.Level)
+        Assert.True(employee.Enabled)
+        Assert.Equal("0000004004", employee.Badge)
     End Sub
 
     <Fact>
@@ -41,14 +48,17 @@ Public Class ListsTests
         Dim list As New AttendantDevices.DeviceList(Of AttendantDevices.Device)
         Dim first As New AttendantDevices.Device("SN-A", AttendantDevices.DeviceModel.R701) With {.Index = 2}
         Dim second As New AttendantDevices.Device("SN-B", AttendantDevices.DeviceModel.Generic) With {.Index = 1}
+        Dim third As New AttendantDevices.Device("SN-C")
         list.Add(first)
         list.Add(second)
+        list.Add(third)
 
         Assert.Same(second, list.Find("SN-B", True))
         Assert.Same(second, list.SelectedItem)
         Assert.Null(list.Find("SN-Z"))
+        Assert.Same(third, list.Find("SN-C"))
         list.Sort()
-        Assert.Equal({"SN-B", "SN-A"}, list.Items.Select(Function(d) d.SerialNumber))
+        Assert.Equal({"SN-C", "SN-B", "SN-A"}, list.Items.Select(Function(d) d.SerialNumber))
     End Sub
 
     <Fact>

@@ -96,8 +96,9 @@ Public Class RecordStringsTests
 
     <Fact>
     Public Sub AccountRoundTrip()
-        Dim profile As New Account.Structures.Account
+        Dim profile As New Account.Structures.Account With {.CompanyURL = "https://vecchia.example"}
         profile.Clear()
+        Assert.Equal("", profile.CompanyURL)
         profile.Username = "m.rossi@demo.example"
         profile.FirstName = "Mario"
         profile.LastName = "Rossi"

@@ -46,7 +46,7 @@ Namespace AttendantDevices
 
             Try
 
-                If Not String.IsNullOrEmpty(deviceString) Then
+                If Not String.IsNullOrEmpty(serialNumber) Then
 
                     _SerialNumber = serialNumber
                     _Model = DeviceModel.Generic

@@ -49,8 +49,7 @@ Namespace AttendantDevices
 
                 If Not IsNothing(Items) Then
 
-                    ' Counts the items before the match. With no match it ends equal to the item
-                    ' count, so 3 items give 3.
+                    ' Counts the items before the match; with no match nothing is selected (-1).
                     Dim intIndex As Integer = 0
 
                     For Each objDevice In Items
@@ -66,7 +65,7 @@ Namespace AttendantDevices
                     Next
 
                     If selectResult Then
-                        SelectedIndex = intIndex
+                        SelectedIndex = If(IsNothing(objValue), -1, intIndex)
                     End If
 
                 End If

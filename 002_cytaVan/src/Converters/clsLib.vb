@@ -456,7 +456,8 @@ Public NotInheritable Class clsCryptoService
             Crypt_Stream.Write(fromBase64String, 0, fromBase64String.Length)
             Crypt_Stream.FlushFinalBlock()
         Catch ex As Exception
-
+            ' A wrong key or text that is not Base64 gives the caller the error, not an empty text.
+            Throw
         End Try
 
 

@@ -45,6 +45,7 @@ Public Class Employee
             Enabled = False
             Level = EmployeeLevel.User
             Password = ""
+            Finger = ""
             Badge = ""
         Catch ex As Exception
         End Try
@@ -53,7 +54,7 @@ Public Class Employee
     Public Sub SetPermission(userPermission As Permission)
         Try
             Dim logID As String = EventLogger.EventLogType.User & "01"
-            If IsNothing(userPermission) OrElse userPermission.ID < 0 Then
+            If Not IsNothing(userPermission) AndAlso userPermission.ID >= 0 Then
                 BaseKit.Logger.Add("Creazione nuovo utente", ListLogType, EventLogger.EventLogLevel.StepByStep, "-01")
                 ID = userPermission.ID
                 Level = userPermission.Level

@@ -138,9 +138,10 @@ Namespace Employees
 
         Public Sub Clear() Implements IEmployee.Clear
 
-            ' FirstName, LastName and Stringa are not reset, so after Clear FullName can still
-            ' show the old names.
+            ' Stringa is not reset.
             Me.ID = -1
+            Me.FirstName = ""
+            Me.LastName = ""
             Me.Username = ""
             Me.Enabled = False
             Me.Level = EmployeeLevel.User

@@ -58,6 +58,7 @@ Namespace EventLogger
                     Me.Settings.LogLevel = LogLevel
                     Me.Settings.RuntimeMode = RuntimeMode
                     Me.Settings.DebugMode = DebugMode
+                    Me.Settings.ShowFeedback = ShowFeedback
 
                     Me.Logs = New List(Of EventLog)
 
@@ -231,27 +232,27 @@ Namespace EventLogger
                     End If
 
                     ' This constructor truncates an existing file at FilePath.
-                    Dim writer As New System.IO.StreamWriter(Me.Settings.FilePath)
+                    Using writer As New System.IO.StreamWriter(Me.Settings.FilePath)
 
-                    ' Added after the file is opened but before the loop, so it appears in the
-                    ' file if its level passes the filter.
-                    Me.Add("Scrittura file log (" & Me.Settings.FilePath & ")", EventLogType.Log, EventLogLevel.Info)
+                        ' Added after the file is opened but before the loop, so it appears in the
+                        ' file if its level passes the filter.
+                        Me.Add("Scrittura file log (" & Me.Settings.FilePath & ")", EventLogType.Log, EventLogLevel.Info)
 
-                    For Each log In Me.Logs
+                        For Each log In Me.Logs
 
-                        writer.WriteLine(log.ToString)
+                            writer.WriteLine(log.ToString)
 
-                    Next
+                        Next
 
-                    ' Written on its own because the loop has already finished, and only when Info
-                    ' passes the filter, so that it is then the last list item.
-                    If Me.Add(Description, EventLogType.Log, EventLogLevel.Info).Result Then
+                        ' Written on its own because the loop has already finished, and only when Info
+                        ' passes the filter, so that it is then the last list item.
+                        If Me.Add(Description, EventLogType.Log, EventLogLevel.Info).Result Then
 
-                        writer.WriteLine(Me.Logs.Item(Me.Logs.Count - 1).ToString)
+                            writer.WriteLine(Me.Logs.Item(Me.Logs.Count - 1).ToString)
 
-                    End If
+                        End If
 
-                    writer.Close()
+                    End Using
 
                     ' Cleared after the two Adds above, which set it, so these bookkeeping entries
                     ' alone do not trigger another write.
@@ -298,23 +299,23 @@ Namespace EventLogger
 
                 End If
 
-                Dim writer As New System.IO.StreamWriter(Me.Settings.FilePath)
+                Using writer As New System.IO.StreamWriter(Me.Settings.FilePath)
 
-                Me.Add("Scrittura file log (" & Me.Settings.FilePath & ")", EventLogType.Log, EventLogLevel.Info)
+                    Me.Add("Scrittura file log (" & Me.Settings.FilePath & ")", EventLogType.Log, EventLogLevel.Info)
 
-                For Each log In Me.Logs
+                    For Each log In Me.Logs
 
-                    writer.WriteLine(log.ToString)
+                        writer.WriteLine(log.ToString)
 
-                Next
+                    Next
 
-                If Me.Add("Creazione file log completata", EventLogType.Log, EventLogLevel.Info).Result Then
+                    If Me.Add("Creazione file log completata", EventLogType.Log, EventLogLevel.Info).Result Then
 
-                    writer.WriteLine(Me.Logs.Item(Me.Logs.Count - 1).ToString)
+                        writer.WriteLine(Me.Logs.Item(Me.Logs.Count - 1).ToString)
 
-                End If
+                    End If
 
-                writer.Close()
+                End Using
 
                 result.Result = True
                 result.Description = "Creazione file log completata"

@@ -39,7 +39,7 @@ Namespace EventLogger
         Executing
     End Enum
     Public Enum EventLogAction
-        Clear = 1
+        Clear = 0
         Add = 1
         Copy = 2
         Remove = 3

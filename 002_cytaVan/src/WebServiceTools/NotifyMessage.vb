@@ -34,6 +34,7 @@ Namespace WebServiceTools
                 Title = ""
                 Description = ""
                 Group = ""
+                SerialNumber = ""
                 Type = NotifyType.Generic
                 Product = NotifyProductType.Cloud
                 ' Clear assigns a fresh list, so copies made before Clear keep the old list and

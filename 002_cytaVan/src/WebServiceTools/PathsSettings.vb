@@ -17,6 +17,7 @@ Namespace WebServiceTools
                 DefaultFolder = ""
                 TempFolder = ""
                 UserFolder = ""
+                ProgramFolder = ""
                 ReportCustom = ""
                 ReportStandard = ""
                 ReportSpool = ""

@@ -22,6 +22,7 @@ Namespace WebServiceTools
             Anteprima_WindowMax = 0
             RemoteDatabase = 0
             DestinazioneReport = 0
+            NomeReport = ""
             Param01 = ""
             Param02 = ""
             Param03 = ""

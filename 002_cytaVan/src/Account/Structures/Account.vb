@@ -255,6 +255,7 @@ Namespace Account.Structures
             FirstName = ""
             LastName = ""
             CompanyCode = ""
+            CompanyURL = ""
             Email = ""
             VerifiedEmail = False
             Password = ""
