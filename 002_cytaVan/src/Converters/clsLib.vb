@@ -346,7 +346,7 @@ Public Class cytaVanList(Of T)
         Dim EventID As String = CStr(2) & "01"
         Dim Results As Integer = -1
         Try
-            BaseKit.Logger.Add("Tentativo lettura elemento (" & item.ToString & ")", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
+            BaseKit.Logger.Add("Tentativo lettura elemento (" & Convert.ToString(item) & ")", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
             Results = Items.IndexOf(item)
             BaseKit.Logger.Add("Lettura elemento completata", ListLogType, EventLogger.EventLogLevel.Info, EventID & "-02")
         Catch ex As Exception
@@ -358,9 +358,9 @@ Public Class cytaVanList(Of T)
         Dim EventID As String = CStr(2) & "02"
         Dim Results As Boolean = False
         Try
-            BaseKit.Logger.Add("Tentativo aggiunta elemento (" & item.ToString & ")", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
+            BaseKit.Logger.Add("Tentativo aggiunta elemento (" & Convert.ToString(item) & ")", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
             Results = Items.Contains(item)
-            BaseKit.Logger.Add("Aggiunto nuovo elemento (" & item.ToString & ")", ListLogType, EventLogger.EventLogLevel.Info, EventID & "-02")
+            BaseKit.Logger.Add("Aggiunto nuovo elemento (" & Convert.ToString(item) & ")", ListLogType, EventLogger.EventLogLevel.Info, EventID & "-02")
         Catch ex As Exception
             BaseKit.Logger.Add(ex.Message, ListLogType, EventLogger.EventLogLevel.ERROR, EventID & "-01")
         End Try
@@ -370,9 +370,9 @@ Public Class cytaVanList(Of T)
         Dim EventID As String = CStr(2) & "03"
         Dim Results As Boolean = False
         Try
-            BaseKit.Logger.Add("Tentativo rimozione elemento (" & item.ToString & ")", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
+            BaseKit.Logger.Add("Tentativo rimozione elemento (" & Convert.ToString(item) & ")", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
             Results = Items.Remove(item)
-            BaseKit.Logger.Add("Rimozione elemento (" & item.ToString & ")", ListLogType, EventLogger.EventLogLevel.Info, EventID & "-02")
+            BaseKit.Logger.Add("Rimozione elemento (" & Convert.ToString(item) & ")", ListLogType, EventLogger.EventLogLevel.Info, EventID & "-02")
         Catch ex As Exception
             BaseKit.Logger.Add(ex.Message, ListLogType, EventLogger.EventLogLevel.ERROR, EventID & "-01")
         End Try

@@ -161,7 +161,7 @@ Partial Public Class Functions
         Try
             Dim indexVariable As Integer = 0
 
-            If dataArray.Length > indexVariable Then result.Code = dataArray(indexVariable)
+            If dataArray.Length > indexVariable Then result.Code = Functions.stringRebuild(dataArray(indexVariable))
             indexVariable += 1
             If dataArray.Length > indexVariable Then result.ID = Functions.stringRebuild(dataArray(indexVariable))
             indexVariable += 1
