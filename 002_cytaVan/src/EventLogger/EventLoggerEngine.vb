@@ -59,6 +59,8 @@ Namespace EventLogger
                     Me.Settings.RuntimeMode = RuntimeMode
                     Me.Settings.DebugMode = DebugMode
                     Me.Settings.ShowFeedback = ShowFeedback
+                    ' Feedback asked for here is shown as a pop-up for each kept entry.
+                    Me.Settings.ShowMessage = ShowFeedback
 
                     Me.Logs = New List(Of EventLog)
 
