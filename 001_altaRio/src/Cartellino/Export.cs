@@ -45,7 +45,6 @@ namespace altaRio.Cartellino
                 {
 
                     String Response = "";
-                    bool UseSSL = false;
 
                     Uri SiteUri = new Uri(URL);
 
