@@ -115,7 +115,7 @@ Namespace AttendantDevices
 
                 ' Description is never empty, so index 7 with no description gives "[0007]
                 ' Dispositivo 0007". Any exception yields an empty string.
-                strValue = "[" & Index.ToString("0000") & "] " & Description & "".Trim
+                strValue = "[" & Index.ToString("0000") & "] " & Description
 
             Catch ex As Exception
 
@@ -158,8 +158,6 @@ Namespace AttendantDevices
             Set(ByVal value As Structures.Device)
 
                 Try
-
-                    Dim bH As Boolean = IsNothing(value)
 
                     ' Writes fields directly, including the read-only serial, model and hardware
                     ' version. It skips checkChanged, leaves Changed as it is and raises no

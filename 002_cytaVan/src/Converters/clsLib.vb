@@ -197,7 +197,7 @@ Public Class cytaVanClass
     Public Changed As Boolean = False
     Protected Friend ListLogType As EventLogger.EventLogType = EventLogger.EventLogType.BaseClass
     Public Function checkChanged(ByVal oldValue As Object, ByVal newValue As Object, <Runtime.CompilerServices.CallerMemberName> Optional ByVal propertyName As String = "") As Boolean
-        Dim EventID As String = CStr(2) & "01"
+        Dim EventID As String = 2 & "01"
         Dim Results As Boolean = False
         Try
             Results = If(IsNothing(oldValue), Not IsNothing(newValue), IsNothing(newValue))
@@ -223,7 +223,7 @@ Public Class cytaVanList(Of T)
     Public Event ItemAdded()
     Default Public Property Item(ByVal index As Integer) As T Implements IList(Of T).Item
         Get
-            Dim EventID As String = CStr(3) & "01"
+            Dim EventID As String = 3 & "01"
             Dim Results As T
             Try
                 Results = Items(index)
@@ -234,7 +234,7 @@ Public Class cytaVanList(Of T)
             Return Results
         End Get
         Set(ByVal value As T)
-            Dim EventID As String = CStr(4) & "01"
+            Dim EventID As String = 4 & "01"
             Try
                 If Not IsNothing(value) Then
                     Items(index) = value
@@ -246,7 +246,6 @@ Public Class cytaVanList(Of T)
     End Property
     Public ReadOnly Property SelectedItem As T
         Get
-            Dim EventID As String = CStr(3) & "02"
             Dim Results As T = Nothing
             Try
                 If Items.Count > 0 AndAlso SelectedIndex >= 0 Then
@@ -268,7 +267,7 @@ Public Class cytaVanList(Of T)
     End Sub
     Public ReadOnly Property Count As Integer Implements ICollection(Of T).Count
         Get
-            Dim EventID As String = CStr(3) & "03"
+            Dim EventID As String = 3 & "03"
             Dim Results As Integer = -1
             Try
                 Results = Items.Count
@@ -281,24 +280,23 @@ Public Class cytaVanList(Of T)
     End Property
     Public ReadOnly Property IsReadOnly As Boolean Implements ICollection(Of T).IsReadOnly
         Get
-            Dim EventID As String = CStr(3) & "04"
             Dim Results As Boolean = False
             Return Results
         End Get
     End Property
     Public Sub Insert(ByVal index As Integer, ByVal item As T) Implements IList(Of T).Insert
-        Dim EventID As String = CStr(1) & "01"
+        Dim EventID As String = 1 & "01"
         Try
-            BaseKit.Logger.Add("Tentativo inserimento elemento all'indice " & CStr(index) & "", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
+            BaseKit.Logger.Add("Tentativo inserimento elemento all'indice " & index, ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
             Items.Insert(index, item)
             RaiseEvent ListChanged()
-            BaseKit.Logger.Add("Aggiunto elemento all'indice " & CStr(index) & "", ListLogType, EventLogger.EventLogLevel.Info, EventID & "-02")
+            BaseKit.Logger.Add("Aggiunto elemento all'indice " & index, ListLogType, EventLogger.EventLogLevel.Info, EventID & "-02")
         Catch ex As Exception
             BaseKit.Logger.Add(ex.Message, ListLogType, EventLogger.EventLogLevel.ERROR, EventID & "-01")
         End Try
     End Sub
     Public Sub RemoveAt(ByVal index As Integer) Implements IList(Of T).RemoveAt
-        Dim EventID As String = CStr(1) & "02"
+        Dim EventID As String = 1 & "02"
         Try
             BaseKit.Logger.Add("Tentativo rimozione elemento (#" & index & ")", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
             Items.RemoveAt(index)
@@ -309,7 +307,7 @@ Public Class cytaVanList(Of T)
         End Try
     End Sub
     Public Sub Add(ByVal item As T) Implements ICollection(Of T).Add
-        Dim EventID As String = CStr(1) & "03"
+        Dim EventID As String = 1 & "03"
         Try
             BaseKit.Logger.Add("Tentativo aggiunta elemento", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
             Items.Add(item)
@@ -321,7 +319,7 @@ Public Class cytaVanList(Of T)
         End Try
     End Sub
     Public Sub Clear() Implements ICollection(Of T).Clear
-        Dim EventID As String = CStr(1) & "04"
+        Dim EventID As String = 1 & "04"
         Try
             BaseKit.Logger.Add("Tentativo pulizia lista utenti", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
             Items.Clear()
@@ -332,18 +330,18 @@ Public Class cytaVanList(Of T)
         End Try
     End Sub
     Public Sub CopyTo(ByVal array() As T, ByVal arrayIndex As Integer) Implements ICollection(Of T).CopyTo
-        Dim EventID As String = CStr(1) & "05"
+        Dim EventID As String = 1 & "05"
         Try
-            BaseKit.Logger.Add("Tentativo copia (" & CStr(arrayIndex) & ")", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
+            BaseKit.Logger.Add("Tentativo copia (" & arrayIndex & ")", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
             Items.CopyTo(array, arrayIndex)
             RaiseEvent ListChanged()
-            BaseKit.Logger.Add("Copia elemento (" & CStr(arrayIndex) & ")", ListLogType, EventLogger.EventLogLevel.Info, EventID & "-01")
+            BaseKit.Logger.Add("Copia elemento (" & arrayIndex & ")", ListLogType, EventLogger.EventLogLevel.Info, EventID & "-01")
         Catch ex As Exception
             BaseKit.Logger.Add(ex.Message, ListLogType, EventLogger.EventLogLevel.ERROR, EventID & "-01")
         End Try
     End Sub
     Public Overridable Function IndexOf(ByVal item As T) As Integer Implements IList(Of T).IndexOf
-        Dim EventID As String = CStr(2) & "01"
+        Dim EventID As String = 2 & "01"
         Dim Results As Integer = -1
         Try
             BaseKit.Logger.Add("Tentativo lettura elemento (" & Convert.ToString(item) & ")", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
@@ -355,7 +353,7 @@ Public Class cytaVanList(Of T)
         Return Results
     End Function
     Public Function Contains(ByVal item As T) As Boolean Implements ICollection(Of T).Contains
-        Dim EventID As String = CStr(2) & "02"
+        Dim EventID As String = 2 & "02"
         Dim Results As Boolean = False
         Try
             BaseKit.Logger.Add("Tentativo aggiunta elemento (" & Convert.ToString(item) & ")", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
@@ -367,7 +365,7 @@ Public Class cytaVanList(Of T)
         Return Results
     End Function
     Public Function Remove(ByVal item As T) As Boolean Implements ICollection(Of T).Remove
-        Dim EventID As String = CStr(2) & "03"
+        Dim EventID As String = 2 & "03"
         Dim Results As Boolean = False
         Try
             BaseKit.Logger.Add("Tentativo rimozione elemento (" & Convert.ToString(item) & ")", ListLogType, EventLogger.EventLogLevel.Debug, EventID & "-01")
@@ -379,7 +377,7 @@ Public Class cytaVanList(Of T)
         Return Results
     End Function
     Public Function GetEnumerator() As System.Collections.Generic.IEnumerator(Of T) Implements IEnumerable(Of T).GetEnumerator
-        Dim EventID As String = CStr(2) & "04"
+        Dim EventID As String = 2 & "04"
         Dim Results As System.Collections.Generic.IEnumerator(Of T)
         Try
             Results = Items.GetEnumerator
@@ -390,7 +388,6 @@ Public Class cytaVanList(Of T)
     End Function
 
     Private Function System_Collections_IEnumerable_GetEnumerator() As System.Collections.IEnumerator Implements IEnumerable.GetEnumerator
-        Dim EventID As String = CStr(2) & "05"
         Dim Results As System.Collections.IEnumerator
         Results = GetEnumerator()
         Return Results

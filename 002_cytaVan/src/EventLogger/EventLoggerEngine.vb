@@ -337,10 +337,9 @@ Namespace EventLogger
         End Function
 
         ''' <summary>
-        ''' Returned as Object and converted to EventLog by the caller's variable. On failure a
-        ''' default EventLog is returned.
+        ''' On failure a default EventLog is returned.
         ''' </summary>
-        Private Function CreateEventLog(ByVal logDescription As String, ByVal logType As EventLogType, ByVal logLevel As EventLogLevel, Optional ByVal logID As String = "") As Object
+        Private Function CreateEventLog(ByVal logDescription As String, ByVal logType As EventLogType, ByVal logLevel As EventLogLevel, Optional ByVal logID As String = "") As EventLog
 
             Dim log As New EventLog
 

@@ -37,13 +37,13 @@ Namespace Settings
                     value.Values.VerifyMode.FingerPrint = "33"
                     value.Values.VerifyMode.Password = "34"
                     value.Values.VerifyMode.Badge = "35"
-                    value.Values.InOut.IO = CStr(0)
-                    value.Values.InOut.In1 = CStr(1)
-                    value.Values.InOut.In2 = CStr(2)
-                    value.Values.InOut.In3 = CStr(3)
-                    value.Values.InOut.Out1 = CStr(4)
-                    value.Values.InOut.Out2 = CStr(5)
-                    value.Values.InOut.Out3 = CStr(6)
+                    value.Values.InOut.IO = "0"
+                    value.Values.InOut.In1 = "1"
+                    value.Values.InOut.In2 = "2"
+                    value.Values.InOut.In3 = "3"
+                    value.Values.InOut.Out1 = "4"
+                    value.Values.InOut.Out2 = "5"
+                    value.Values.InOut.Out3 = "6"
                 Catch ex As Exception
                 End Try
                 Return value

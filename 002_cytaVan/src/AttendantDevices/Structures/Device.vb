@@ -16,8 +16,6 @@ Public Structure Device
     ''' </summary>
     Sub New(ByVal serialNumber As String)
 
-        Dim err_log As String = CInt(0).ToString & "01"
-
         Try
             _SerialNumber = serialNumber
             _Model = DeviceModel.Generic
@@ -27,8 +25,6 @@ Public Structure Device
 
     End Sub
     Sub New(ByVal serialNumber As String, ByVal model As DeviceModel)
-
-        Dim err_log As String = CInt(0).ToString & "02"
 
         Try
             _SerialNumber = serialNumber
@@ -43,8 +39,6 @@ Public Structure Device
     ''' HWVersion can only be set through this constructor.
     ''' </summary>
     Sub New(ByVal serialNumber As String, ByVal model As DeviceModel, HWVersion As Integer)
-
-        Dim err_log As String = CInt(0).ToString & "02"
 
         Try
             _SerialNumber = serialNumber
@@ -67,7 +61,7 @@ Public Structure Device
 
         Try
 
-            res = "[" & Index.ToString("0000") & "] " & Description & "".Trim
+            res = "[" & Index.ToString("0000") & "] " & Description
 
         Catch ex As Exception
 

@@ -76,7 +76,7 @@ Partial Public Class Functions
             indexVariable += 1
             If dataArray.Length > indexVariable Then result.EmployeeCode = (Functions.stringRebuild(dataArray(indexVariable)))
             indexVariable += 1
-            If dataArray.Length > indexVariable Then result.CreationDate = Functions.stringRebuild(CStr(Converters.FromString.ToDate(dataArray(indexVariable))))
+            If dataArray.Length > indexVariable Then result.CreationDate = Converters.FromString.ToDate(Functions.stringRebuild(dataArray(indexVariable)))
             indexVariable += 1
             If dataArray.Length > indexVariable Then result.LastEdit = Converters.FromString.ToDateTime(Functions.stringRebuild(dataArray(indexVariable)))
             indexVariable += 1
