@@ -540,14 +540,14 @@ Public Class attendantWebServiceTools
         Dim rVal As String = "KO|"
         Try
             Dim risp As String = _richiestaHTTP(_uri, _comando, _method)
-            Dim risp1 As String = ""
+            Dim remoteHash As String = ""
             Dim verifyOK As Boolean = False
             If risp.Length > 0 Then
                 Dim ris() As String = risp.Split("|"c)
-                risp1 = ris(0)
-                If Utility.Functions.hashcodeCreate(risp.Substring(ris(0).Length + 1)) = risp1 Then
+                remoteHash = ris(0)
+                If Utility.Functions.hashcodeCreate(risp.Substring(ris(0).Length + 1)) = remoteHash Then
                     verifyOK = True
-                ElseIf Utility.Functions.hashcodeCreateStandard(risp.Substring(ris(0).Length + 1)) = risp1 Then
+                ElseIf Utility.Functions.hashcodeCreateStandard(risp.Substring(ris(0).Length + 1)) = remoteHash Then
                     verifyOK = True
 
                 End If
@@ -643,16 +643,16 @@ Public Class attendantWebServiceTools
             If Me.ServerDisponibile Then
                 Try
                     Dim risp As String = _richiestaHTTP(_uri, _comando, _dataString, _method)
-                    Dim risp1 As String = ""
+                    Dim remoteHash As String = ""
                     Dim verifyOK As Boolean = False
                     If risp.Length > 0 Then
                         risp = risp.Replace("""", "")
                         Dim ris() As String = risp.Split("|"c)
-                        risp1 = ris(0)
+                        remoteHash = ris(0)
 
-                        If Utility.Functions.hashcodeCreate(risp.Substring(ris(0).Length + 1)) = risp1 Then
+                        If Utility.Functions.hashcodeCreate(risp.Substring(ris(0).Length + 1)) = remoteHash Then
                             verifyOK = True
-                        ElseIf Utility.Functions.hashcodeCreateStandard(risp.Substring(ris(0).Length + 1)) = risp1 Then
+                        ElseIf Utility.Functions.hashcodeCreateStandard(risp.Substring(ris(0).Length + 1)) = remoteHash Then
                             verifyOK = True
 
                         End If

@@ -643,10 +643,10 @@ Public Class clsClientWebServiceTools
 
         Try
 
-            Dim _httpClient As New Uri(_richiesta)
-            Select Case _httpClient.Scheme
+            Dim _indirizzo As New Uri(_richiesta)
+            Select Case _indirizzo.Scheme
                 Case System.Uri.UriSchemeHttp
-                    Dim _http As Net.HttpWebRequest = Net.WebRequest.Create(_httpClient)
+                    Dim _http As Net.HttpWebRequest = Net.WebRequest.Create(_indirizzo)
                     _http.Method = "GET"
 
                     Dim risposta As Net.HttpWebResponse = _http.GetResponse
@@ -659,7 +659,7 @@ Public Class clsClientWebServiceTools
                     ' Chiusura della connessione HTTP ...
                     risposta.Close()
                 Case System.Uri.UriSchemeHttps
-                    Dim _http As Net.HttpWebRequest = Net.WebRequest.Create(_httpClient)
+                    Dim _http As Net.HttpWebRequest = Net.WebRequest.Create(_indirizzo)
                     _http.Method = "GET"
 
                     Dim risposta As Net.HttpWebResponse = _http.GetResponse
@@ -763,10 +763,10 @@ Public Class clsClientWebServiceTools
         _richiesta = _uri & "/" & _hashcode & "|" & _comando
 
         Try
-            Dim _httpClient As New Uri(_richiesta)
-            Select Case _httpClient.Scheme
+            Dim _indirizzo As New Uri(_richiesta)
+            Select Case _indirizzo.Scheme
                 Case System.Uri.UriSchemeHttp
-                    Dim _http As Net.HttpWebRequest = Net.WebRequest.Create(_httpClient)
+                    Dim _http As Net.HttpWebRequest = Net.WebRequest.Create(_indirizzo)
                     _http.Method = "POST"
                     _http.ContentType = "file"
                     _http.ContentLength = _dataBytes.Length
@@ -781,7 +781,7 @@ Public Class clsClientWebServiceTools
                     ' Chiusura della connessione HTTP ...
                     _httpResponse.Close()
                 Case System.Uri.UriSchemeHttps
-                    Dim _http As Net.HttpWebRequest = Net.WebRequest.Create(_httpClient)
+                    Dim _http As Net.HttpWebRequest = Net.WebRequest.Create(_indirizzo)
                     _http.Method = "POST"
                     _http.ContentType = "file"
                     _http.ContentLength = _dataBytes.Length

@@ -387,7 +387,7 @@ Public Class cytaVanList(Of T)
         Return Results
     End Function
 
-    Private Function System_Collections_IEnumerable_GetEnumerator() As System.Collections.IEnumerator Implements IEnumerable.GetEnumerator
+    Private Function IEnumerable_GetEnumerator() As System.Collections.IEnumerator Implements IEnumerable.GetEnumerator
         Dim Results As System.Collections.IEnumerator
         Results = GetEnumerator()
         Return Results
@@ -447,10 +447,10 @@ Public NotInheritable Class clsCryptoService
         ' Create the decoder to write to the stream.
         Try
             ' Convert the encrypted text string to a byte array.
-            Dim fromBase64String() As Byte = Convert.FromBase64String(encryptedtext)
+            Dim encryptedBytes() As Byte = Convert.FromBase64String(encryptedtext)
             Dim Crypt_Stream As New Security.Cryptography.CryptoStream(Mem_Stream, TripleDes.CreateDecryptor, Security.Cryptography.CryptoStreamMode.Write)
             ' Use the crypto stream to write the byte array to the stream.
-            Crypt_Stream.Write(fromBase64String, 0, fromBase64String.Length)
+            Crypt_Stream.Write(encryptedBytes, 0, encryptedBytes.Length)
             Crypt_Stream.FlushFinalBlock()
         Catch ex As Exception
             ' A wrong key or text that is not Base64 gives the caller the error, not an empty text.

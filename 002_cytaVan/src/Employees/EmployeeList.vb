@@ -115,9 +115,9 @@ Public Class EmployeeList(Of T As Employee)
         Try
             BaseKit.Logger.Add("Ricerca utente (ID " & targetID.ToString & ")", EventLogger.EventLogType.User, EventLogger.EventLogLevel.Debug, logID & "-01")
             If Not IsNothing(Items) Then
-                For Each t As T In Items
-                    If t.ID = targetID Then
-                        Find = t
+                For Each employee As T In Items
+                    If employee.ID = targetID Then
+                        Find = employee
                         Exit For
                     End If
                 Next

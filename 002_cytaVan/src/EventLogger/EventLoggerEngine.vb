@@ -345,7 +345,7 @@ Namespace EventLogger
 
             Try
 
-                Dim _i As String = ""
+                Dim eventID As String = ""
 
                 Try
 
@@ -353,7 +353,7 @@ Namespace EventLogger
                     ' example, a type with value 3 at ERROR level and no logID gives "03x9999".
                     If IsNumeric(logType) Then
 
-                        _i = CInt(logType).ToString("00")
+                        eventID = CInt(logType).ToString("00")
 
                     End If
 
@@ -365,30 +365,30 @@ Namespace EventLogger
 
                     Case Is = EventLogger.EventLogLevel.ERROR
 
-                        _i &= "x"
+                        eventID &= "x"
 
                     Case Is = EventLogger.EventLogLevel.Info
 
-                        _i &= "i"
+                        eventID &= "i"
 
                     Case Is = EventLogger.EventLogLevel.Result
 
-                        _i &= "r"
+                        eventID &= "r"
 
                     Case Is = EventLogger.EventLogLevel.Debug
 
-                        _i &= "d"
+                        eventID &= "d"
 
                     Case Is = EventLogger.EventLogLevel.StepByStep
 
-                        _i &= "s"
+                        eventID &= "s"
 
                 End Select
 
                 ' A Nothing logID throws here, and the catch returns the default EventLog.
-                _i &= If(logID.Length > 0, logID, "9999")
+                eventID &= If(logID.Length > 0, logID, "9999")
 
-                log = New EventLog With {.ID = _i, _
+                log = New EventLog With {.ID = eventID, _
                                          .Description = logDescription, _
                                          .Type = logType, _
                                          .Level = logLevel, _

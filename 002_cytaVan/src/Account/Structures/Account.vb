@@ -13,10 +13,7 @@ Namespace Account.Structures
     ''' </summary>
     Public Structure Account
         Implements IAccount
-        ''' <summary>
-        ''' This field backs Username; the structure has no separate ID property.
-        ''' </summary>
-        Private _ID As String
+        Private _NomeUtente As String
         Private _Nome As String
         Private _Cognome As String
         Private _Azienda As String
@@ -42,10 +39,10 @@ Namespace Account.Structures
 
         Public Property Username As String Implements IAccount.Username
             Get
-                Return _ID
+                Return _NomeUtente
             End Get
             Set(value As String)
-                _ID = value
+                _NomeUtente = value
             End Set
         End Property
         Public Property FirstName As String Implements IAccount.FirstName
