@@ -111,10 +111,10 @@ Public Class FromString
         Dim Results As Employees.EmployeeLevel = Employees.EmployeeLevel.User
         Try
             Dim val As Integer = If(IsNumeric(value), CInt(value), 0)
-            If val < 0 Then
-                val = 0
+            If val < Employees.EmployeeLevel.User Then
+                val = Employees.EmployeeLevel.User
             Else
-                If val > 2 Then val = 2
+                If val > Employees.EmployeeLevel.SuperUser Then val = Employees.EmployeeLevel.SuperUser
             End If
             Results = val
         Catch ex As Exception
